@@ -1,0 +1,1 @@
+; Script de exemplo instalado nas configurações do usuário
