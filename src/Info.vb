@@ -36,7 +36,7 @@ Public Class Info
         
     End Sub
 
-    Private Sub btnFechar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFechar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFechar.Click
         Form1.btnInstalar.Focus()
         Me.Close()
         Me.Dispose()
