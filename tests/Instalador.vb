@@ -86,7 +86,7 @@ Public Class Instalador
     Public Shared Sub Keys(ByVal window As String, ByVal ParamArray keys As String())
         If Run("xdotool", "getwindowfocus", "-f").Trim <> window Then
             Run("xdotool", "windowfocus", "--sync", window)
-            Threading.Thread.Sleep(1500) ' Mono takes a while to give the focus to the form's control
+            Threading.Thread.Sleep(500)
         End If
         For Each key In keys
             Run("xdotool", "key", key)
