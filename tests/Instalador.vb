@@ -4,7 +4,8 @@ Imports System.Text
 ''' <summary>
 ''' Starts the built installer as its setup launcher does, in a temp folder of its own beside its own
 ''' setup.ini, with its own XDG_CONFIG_HOME, under the X display that the tests run in, and drives
-''' its windows with xdotool. Disposing ends it and removes its folder and the Jaws folders.
+''' its windows with xdotool. It begins without the Jaws folders that another run left; disposing ends
+''' it and removes its folder and the Jaws folders.
 ''' </summary>
 Public Class Instalador
     Implements IDisposable
@@ -19,6 +20,7 @@ Public Class Instalador
     Private program As Process
 
     Public Sub New(ByVal ini As String)
+        RemoveJaws()
         Directory.CreateDirectory(Folder)
         File.Copy(Root & "/src/bin/Debug/net48/InstaladorScripts.exe", Folder & "/InstaladorScripts.exe")
         File.WriteAllText(Folder & "/setup.ini", "[Configurations]" & vbLf & "title=" & Title & vbLf & ini)
@@ -131,7 +133,14 @@ Public Class Instalador
             program.Kill()
             program.WaitForExit()
         End If
-        For Each made In {"/Freedom Scientific", "/usr/share/Freedom Scientific", Folder}
+        RemoveJaws()
+        Directory.Delete(Folder, True)
+    End Sub
+
+    ''' <summary>Removes the Jaws stand-in's folders outside the user's settings, which every run on
+    ''' this machine shares.</summary>
+    Private Shared Sub RemoveJaws()
+        For Each made In {"/Freedom Scientific", "/usr/share/Freedom Scientific"}
             If Directory.Exists(made) Then Directory.Delete(made, True)
         Next
     End Sub
