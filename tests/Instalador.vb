@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Text
+Imports Xunit
 
 ''' <summary>
 ''' Starts the built installer as its setup launcher does, in a temp folder of its own beside its own
@@ -106,6 +107,15 @@ Public Class Instalador
             Threading.Thread.Sleep(200)
         Loop
         Return Nothing
+    End Function
+
+    ''' <summary>The text of the message box that shows beside the window given, once Return has closed
+    ''' it and the program has ended.</summary>
+    Public Function FinalMessage(ByVal title As String, Optional ByVal beside As String = Nothing) As String
+        Dim text = Message(title, beside)
+        Keys(Windows(title).Last, "Return")
+        Assert.True(Ended)
+        Return text
     End Function
 
     ''' <summary>What the window puts on the X clipboard when these keys are pressed in it.</summary>

@@ -10,10 +10,7 @@ Public Class InstallTests
         Dim window = Instalador.Windows(Instalador.Title).Single
         If checkSecond Then Instalador.Keys(window, "Down", "space")
         Instalador.Keys(window, "alt+i")
-        Dim text = Instalador.Message(boxTitle, window)
-        Instalador.Keys(Instalador.Windows(boxTitle).Last, "Return")
-        Assert.True(app.Ended)
-        Return text
+        Return app.FinalMessage(boxTitle, window)
     End Function
 
     <Fact>

@@ -13,9 +13,7 @@ Public Class StartTests
             Dim window = Instalador.Windows(Instalador.Title).Single
             Assert.Single(Instalador.Windows("Escolha o Jaws"))
             Instalador.Keys(window, "alt+i")
-            Assert.Contains("A instalação foi concluída com êxito!", Instalador.Message(Instalador.Title, window))
-            Instalador.Keys(Instalador.Windows(Instalador.Title).Last, "Return")
-            Assert.True(app.Ended)
+            Assert.Contains("A instalação foi concluída com êxito!", app.FinalMessage(Instalador.Title, window))
             Assert.True(File.Exists(app.Settings("2020.0", "enu") & "a.jss"))
             For Each other In {"9.0", "2019.0", "2030.1"}
                 Assert.False(File.Exists(app.Settings(other, "enu") & "a.jss"))
@@ -79,9 +77,8 @@ Public Class StartTests
         Using app As New Instalador("StartVersion=2020")
             If version IsNot Nothing Then app.Jaws(version, "enu")
             app.Start()
-            Assert.Contains("Não foram encontradas versões do Jaws instaladas!", Instalador.Message(Instalador.Title))
-            Instalador.Keys(Instalador.Windows(Instalador.Title).Single, "Return")
-            Assert.True(app.Ended)
+            Assert.Single(Instalador.Windows(Instalador.Title))
+            Assert.Contains("Não foram encontradas versões do Jaws instaladas!", app.FinalMessage(Instalador.Title))
         End Using
     End Sub
 End Class
