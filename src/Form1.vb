@@ -38,9 +38,6 @@ Public Class Form1
 
         titulo = ReadIni(iniFile, sConfig, "title", String.Empty)
         Me.Text = titulo
-        titulo = Me.Text
-
-        iniFile = Application.StartupPath & "\setup.ini"
 
         lbLista.Text = ReadIni(iniFile, sConfig, "FrameTitle", String.Empty)
 
