@@ -142,17 +142,17 @@ Public Class Form1
         Try
 
             Dim item As ListViewItem
-            Dim sStr As String
+            Dim sVersao As String
 
             For Each item In lv1.Items
                 If item.Checked Then
 
-                    sStr = item.Text.Split(" "c)(1)
+                    sVersao = item.Text.Split(" "c)(1)
 
                     ' GetDirectories throws when this folder is missing; the Catch shows the error
                     ' and the program ends.
                     Dim diSettings As New DirectoryInfo(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Freedom Scientific\jaws\" & _
-                        sStr & "\settings")
+                        sVersao & "\settings")
 
                     Dim direc As DirectoryInfo
                     For Each direc In diSettings.GetDirectories
@@ -168,7 +168,7 @@ Public Class Form1
                                 ' All-users settings of the same version and language; copies
                                 ' still go to the user folder.
                                 Dim configpath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Freedom Scientific\jaws\" & _
-                                    sStr & "\settings\" & direc.Name
+                                    sVersao & "\settings\" & direc.Name
 
                                 If Modify = "1" Then
                                     Dim ConfigName As String = configpath & "\ConfigNames.ini"
